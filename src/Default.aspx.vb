@@ -1,0 +1,3 @@
+Public Class _Default
+    Inherits System.Web.UI.Page
+End Class
