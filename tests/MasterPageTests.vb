@@ -15,6 +15,16 @@ Public Class MasterPageTests
         Return user
     End Function
 
+    ' The menu's items in order, each followed by ";", a child list in parentheses.
+    Private Shared Function Menu(ByVal page As String) As String
+        Dim html As String = Text.RegularExpressions.Regex.Match(page, "RadMenu1"">(.*?)</div>", Text.RegularExpressions.RegexOptions.Singleline).Groups(1).Value
+        Dim items As String = ""
+        For Each token As Text.RegularExpressions.Match In Text.RegularExpressions.Regex.Matches(html, "<ul class|</ul>|>([^<>\s][^<>]*)</")
+            items &= If(token.Value = "<ul class", "(", If(token.Value = "</ul>", ")", token.Groups(1).Value & ";"))
+        Next
+        Return items.TrimEnd(")"c)
+    End Function
+
     <Fact>
     Public Sub SigningInShowsThePageFramedByTheMaster()
         Dim page As String = SignIn("alice", "alice-pw").Page
@@ -29,5 +39,21 @@ Public Class MasterPageTests
         Dim wrong As Browser = SignIn("alice", "wrong")
         Assert.Equal("/Login.aspx", wrong.Url.AbsolutePath)
         Assert.Contains("Your login attempt was not successful", wrong.Page)
+    End Sub
+
+    <Fact>
+    Public Sub EachUserGetsTheMenuOfTheirRoles()
+        Dim userMenu As String = "Search Registrants;Call Log;Reports;(Search History By User;"
+        Dim noRoleMenu As String = "Scanned Forms;Registrants;(Administration;New;)POLST Forms;Call Log;Reports;(Archived Registrants;" &
+            "POLST Forms Entered By User;POLST Forms Updated By User;Registrants by Status;Registrants Updated by User;" &
+            "Scanned Forms Uploaded By User;Search History By User;"
+        Dim adminItems As String = ")Manage Lists;(Call Form: Hospice;Call Form: Hospitals;Call Form: Medic Unit;" &
+            "Call Form: Reason not found;Call Form: Reason for Request;Registrant: Facility of Residence;" &
+            "POLST Form: Signing Phys Cert;POLST Form: HCP Title;POLST Form: PCP Name;POLST Form: Senders;" &
+            "POLST Form: Signature Relationship;POLST Form: Verified Signers;)Users;(New;)Mass Archive;"
+        Assert.Equal(userMenu, Menu(SignIn("alice", "alice-pw").Page))
+        Assert.Equal(noRoleMenu, Menu(SignIn("carol", "carol-pw").Page))
+        Assert.Equal(noRoleMenu & adminItems, Menu(SignIn("bob", "bob-pw").Page))
+        Assert.Equal(userMenu & adminItems, Menu(SignIn("dave", "dave-pw").Page))
     End Sub
 End Class
