@@ -15,11 +15,14 @@ Public Class MasterPageTests
         Return user
     End Function
 
+    Private Shared Function MenuHtml(ByVal page As String) As String
+        Return Text.RegularExpressions.Regex.Match(page, "RadMenu1"".*?</div>", Text.RegularExpressions.RegexOptions.Singleline).Value
+    End Function
+
     ' The menu's items in order, each followed by ";", a child list in parentheses.
     Private Shared Function Menu(ByVal page As String) As String
-        Dim html As String = Text.RegularExpressions.Regex.Match(page, "RadMenu1"">(.*?)</div>", Text.RegularExpressions.RegexOptions.Singleline).Groups(1).Value
         Dim items As String = ""
-        For Each token As Text.RegularExpressions.Match In Text.RegularExpressions.Regex.Matches(html, "<ul class|</ul>|>([^<>\s][^<>]*)</")
+        For Each token As Text.RegularExpressions.Match In Text.RegularExpressions.Regex.Matches(MenuHtml(page), "<ul class|</ul>|>([^<>\s][^<>]*)</")
             items &= If(token.Value = "<ul class", "(", If(token.Value = "</ul>", ")", token.Groups(1).Value & ";"))
         Next
         Return items.TrimEnd(")"c)
@@ -55,5 +58,23 @@ Public Class MasterPageTests
         Assert.Equal(noRoleMenu, Menu(SignIn("carol", "carol-pw").Page))
         Assert.Equal(noRoleMenu & adminItems, Menu(SignIn("bob", "bob-pw").Page))
         Assert.Equal(userMenu & adminItems, Menu(SignIn("dave", "dave-pw").Page))
+    End Sub
+
+    <Fact>
+    Public Sub UncheckingEnableMenuDisablesTheMenuAcrossPostbacks()
+        Dim user As Browser = SignIn("carol", "carol-pw")
+        Dim items As String = Menu(user.Page)
+        Dim box As String = Text.RegularExpressions.Regex.Match(user.Page, "name=""([^""]*chkEnableMenu)""").Groups(1).Value
+        For Each postback As Integer In {1, 2}
+            user.Submit(New Dictionary(Of String, String) From {{"__EVENTTARGET", box}})
+            Assert.Contains("<div disabled=""disabled"" id=""ctl00_RadMenu1"">", user.Page)
+            Assert.DoesNotContain("<a ", MenuHtml(user.Page))
+            Assert.Equal(items, Menu(user.Page))
+            Assert.Contains("<div id=""ctl00_pnlLoginView"" class=""aspNetDisabled"">", user.Page)
+        Next
+
+        user.Submit(New Dictionary(Of String, String) From {{"__EVENTTARGET", box}, {box, "on"}})
+        Assert.Contains("<div id=""ctl00_RadMenu1"">", user.Page)
+        Assert.Contains("<a href=""/apps/forms/ScannedForms.aspx"">Scanned Forms</a>", MenuHtml(user.Page))
     End Sub
 End Class

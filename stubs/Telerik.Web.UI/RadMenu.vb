@@ -1,6 +1,7 @@
 ' Stand-in for the commercial Telerik.Web.UI library, which no registry serves: only the members
 ' that the site calls. RadMenu renders its items as nested lists; an item with a NavigateUrl is a
 ' link, one without is plain text, and a child list is marked after its parent's GroupSettings.Flow.
+' The items are kept in view state; a disabled menu renders disabled, with no links.
 
 Public Enum ItemFlow
     Vertical
@@ -33,6 +34,28 @@ Public Class RadMenu
         MyBase.New(HtmlTextWriterTag.Div)
     End Sub
 
+    Protected Overrides Function SaveViewState() As Object
+        Return New Pair(MyBase.SaveViewState(), SaveItems(Items))
+    End Function
+
+    Private Shared Function SaveItems(ByVal list As List(Of RadMenuItem)) As Object()
+        Return list.Select(Function(item) CObj(New Object() {item.Text, item.NavigateUrl, CInt(item.GroupSettings.Flow), SaveItems(item.Items)})).ToArray()
+    End Function
+
+    Protected Overrides Sub LoadViewState(ByVal savedState As Object)
+        MyBase.LoadViewState(savedState.First)
+        LoadItems(Items, savedState.Second)
+    End Sub
+
+    Private Shared Sub LoadItems(ByVal list As List(Of RadMenuItem), ByVal saved As Object())
+        For Each fields As Object() In saved
+            Dim item As New RadMenuItem(fields(0), fields(1))
+            item.GroupSettings.Flow = fields(2)
+            LoadItems(item.Items, fields(3))
+            list.Add(item)
+        Next
+    End Sub
+
     Protected Overrides Sub RenderContents(ByVal writer As HtmlTextWriter)
         RenderItems(writer, Items, Nothing)
     End Sub
@@ -43,7 +66,7 @@ Public Class RadMenu
         writer.RenderBeginTag(HtmlTextWriterTag.Ul)
         For Each item As RadMenuItem In list
             writer.RenderBeginTag(HtmlTextWriterTag.Li)
-            If item.NavigateUrl <> "" Then
+            If IsEnabled AndAlso item.NavigateUrl <> "" Then
                 writer.AddAttribute(HtmlTextWriterAttribute.Href, ResolveUrl(item.NavigateUrl))
                 writer.RenderBeginTag(HtmlTextWriterTag.A)
             Else
