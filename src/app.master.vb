@@ -47,7 +47,7 @@ Public Class Apps_DefaultMaster
 
         If Not Web.HttpContext.Current.User.IsInRole("User") Then
             Item = New Telerik.Web.UI.RadMenuItem("Registrants")
-            Item.NavigateUrl = "~/apps/Search/SearchRegistrants.aspx"
+            If EnableMenu Then Item.NavigateUrl = "~/apps/Search/SearchRegistrants.aspx"
             Item.GroupSettings.Flow = Telerik.Web.UI.ItemFlow.Vertical
 
             RadMenu1.Items.Add(Item)
