@@ -122,53 +122,53 @@ Public Class Apps_DefaultMaster
             Item.GroupSettings.Flow = Telerik.Web.UI.ItemFlow.Vertical
             RadMenu1.Items.Add(Item)
 
-            Dim PredefinedList1 As Telerik.Web.UI.RadMenuItem = New Telerik.Web.UI.RadMenuItem("Call Form: Hospice", "~/Apps/Lists/Hospice.aspx")
-            PredefinedList1.SkinID = "Web20"
-            Item.Items.Add(PredefinedList1)
+            Dim HospiceList As Telerik.Web.UI.RadMenuItem = New Telerik.Web.UI.RadMenuItem("Call Form: Hospice", "~/Apps/Lists/Hospice.aspx")
+            HospiceList.SkinID = "Web20"
+            Item.Items.Add(HospiceList)
 
-            Dim PredefinedList11 As Telerik.Web.UI.RadMenuItem = New Telerik.Web.UI.RadMenuItem("Call Form: Hospitals", "~/Apps/Lists/Hospital.aspx")
-            PredefinedList11.SkinID = "Web20"
-            Item.Items.Add(PredefinedList11)
+            Dim HospitalList As Telerik.Web.UI.RadMenuItem = New Telerik.Web.UI.RadMenuItem("Call Form: Hospitals", "~/Apps/Lists/Hospital.aspx")
+            HospitalList.SkinID = "Web20"
+            Item.Items.Add(HospitalList)
 
-            Dim PredefinedList4 As Telerik.Web.UI.RadMenuItem = New Telerik.Web.UI.RadMenuItem("Call Form: Medic Unit", "~/Apps/Lists/MedicUnit.aspx")
-            PredefinedList4.SkinID = "Web20"
-            Item.Items.Add(PredefinedList4)
+            Dim MedicUnitList As Telerik.Web.UI.RadMenuItem = New Telerik.Web.UI.RadMenuItem("Call Form: Medic Unit", "~/Apps/Lists/MedicUnit.aspx")
+            MedicUnitList.SkinID = "Web20"
+            Item.Items.Add(MedicUnitList)
 
-            Dim PredefinedList12 As Telerik.Web.UI.RadMenuItem = New Telerik.Web.UI.RadMenuItem("Call Form: Reason not found", "~/Apps/Lists/NotFoundReason.aspx")
-            PredefinedList12.SkinID = "Web20"
-            Item.Items.Add(PredefinedList12)
+            Dim NotFoundReasonList As Telerik.Web.UI.RadMenuItem = New Telerik.Web.UI.RadMenuItem("Call Form: Reason not found", "~/Apps/Lists/NotFoundReason.aspx")
+            NotFoundReasonList.SkinID = "Web20"
+            Item.Items.Add(NotFoundReasonList)
 
-            Dim PredefinedList10 As Telerik.Web.UI.RadMenuItem = New Telerik.Web.UI.RadMenuItem("Call Form: Reason for Request", "~/Apps/Lists/RequestReason.aspx")
-            PredefinedList10.SkinID = "Web20"
-            Item.Items.Add(PredefinedList10)
+            Dim RequestReasonList As Telerik.Web.UI.RadMenuItem = New Telerik.Web.UI.RadMenuItem("Call Form: Reason for Request", "~/Apps/Lists/RequestReason.aspx")
+            RequestReasonList.SkinID = "Web20"
+            Item.Items.Add(RequestReasonList)
 
-            Dim PredefinedList13 As Telerik.Web.UI.RadMenuItem = New Telerik.Web.UI.RadMenuItem("Registrant: Facility of Residence", "~/Apps/Lists/Facility.aspx")
-            PredefinedList13.SkinID = "Web20"
-            Item.Items.Add(PredefinedList13)
+            Dim FacilityList As Telerik.Web.UI.RadMenuItem = New Telerik.Web.UI.RadMenuItem("Registrant: Facility of Residence", "~/Apps/Lists/Facility.aspx")
+            FacilityList.SkinID = "Web20"
+            Item.Items.Add(FacilityList)
 
-            Dim PredefinedList2 As Telerik.Web.UI.RadMenuItem = New Telerik.Web.UI.RadMenuItem("POLST Form: Signing Phys Cert", "~/Apps/Lists/Cert.aspx")
-            PredefinedList2.SkinID = "Web20"
-            Item.Items.Add(PredefinedList2)
+            Dim CertList As Telerik.Web.UI.RadMenuItem = New Telerik.Web.UI.RadMenuItem("POLST Form: Signing Phys Cert", "~/Apps/Lists/Cert.aspx")
+            CertList.SkinID = "Web20"
+            Item.Items.Add(CertList)
 
-            Dim PredefinedList3 As Telerik.Web.UI.RadMenuItem = New Telerik.Web.UI.RadMenuItem("POLST Form: HCP Title", "~/Apps/Lists/HCPTitle.aspx")
-            PredefinedList3.SkinID = "Web20"
-            Item.Items.Add(PredefinedList3)
+            Dim HCPTitleList As Telerik.Web.UI.RadMenuItem = New Telerik.Web.UI.RadMenuItem("POLST Form: HCP Title", "~/Apps/Lists/HCPTitle.aspx")
+            HCPTitleList.SkinID = "Web20"
+            Item.Items.Add(HCPTitleList)
 
-            Dim PredefinedList8 As Telerik.Web.UI.RadMenuItem = New Telerik.Web.UI.RadMenuItem("POLST Form: PCP Name", "~/Apps/Lists/PCP.aspx")
-            PredefinedList8.SkinID = "Web20"
-            Item.Items.Add(PredefinedList8)
+            Dim PCPList As Telerik.Web.UI.RadMenuItem = New Telerik.Web.UI.RadMenuItem("POLST Form: PCP Name", "~/Apps/Lists/PCP.aspx")
+            PCPList.SkinID = "Web20"
+            Item.Items.Add(PCPList)
 
-            Dim PredefinedList7 As Telerik.Web.UI.RadMenuItem = New Telerik.Web.UI.RadMenuItem("POLST Form: Senders", "~/Apps/Lists/ProposedSender.aspx")
-            PredefinedList7.SkinID = "Web20"
-            Item.Items.Add(PredefinedList7)
+            Dim ProposedSenderList As Telerik.Web.UI.RadMenuItem = New Telerik.Web.UI.RadMenuItem("POLST Form: Senders", "~/Apps/Lists/ProposedSender.aspx")
+            ProposedSenderList.SkinID = "Web20"
+            Item.Items.Add(ProposedSenderList)
 
-            Dim PredefinedList5 As Telerik.Web.UI.RadMenuItem = New Telerik.Web.UI.RadMenuItem("POLST Form: Signature Relationship", "~/Apps/Lists/SignatureRelationship.aspx")
-            PredefinedList5.SkinID = "Web20"
-            Item.Items.Add(PredefinedList5)
+            Dim SignatureRelationshipList As Telerik.Web.UI.RadMenuItem = New Telerik.Web.UI.RadMenuItem("POLST Form: Signature Relationship", "~/Apps/Lists/SignatureRelationship.aspx")
+            SignatureRelationshipList.SkinID = "Web20"
+            Item.Items.Add(SignatureRelationshipList)
 
-            Dim PredefinedList9 As Telerik.Web.UI.RadMenuItem = New Telerik.Web.UI.RadMenuItem("POLST Form: Verified Signers", "~/Apps/Lists/VerifiedSigners.aspx")
-            PredefinedList9.SkinID = "Web20"
-            Item.Items.Add(PredefinedList9)
+            Dim VerifiedSignersList As Telerik.Web.UI.RadMenuItem = New Telerik.Web.UI.RadMenuItem("POLST Form: Verified Signers", "~/Apps/Lists/VerifiedSigners.aspx")
+            VerifiedSignersList.SkinID = "Web20"
+            Item.Items.Add(VerifiedSignersList)
             ' Item now points to Users. Manage Lists is already in the menu with its children.
             Item = New Telerik.Web.UI.RadMenuItem("Users")
 
